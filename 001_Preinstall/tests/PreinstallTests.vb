@@ -1,0 +1,59 @@
+Imports System.Security.Cryptography
+Imports System.Text
+
+Public Class PreinstallTests
+    Private ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "preinstall-" & Guid.NewGuid().ToString("n"))
+
+    Public Sub New()
+        Directory.CreateDirectory(Folder)
+        BASE_FOLDER = Folder & "/"
+    End Sub
+
+    Private Shared Function Md5Hex(ByVal text As String) As String
+        Return String.Concat(MD5.Create().ComputeHash(Encoding.Default.GetBytes(text)).Select(Function(b) b.ToString("x2")))
+    End Function
+
+    Private Shared Sub Press(ByVal target As Control, ByVal key As Keys)
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {New KeyEventArgs(key)})
+    End Sub
+
+    <Fact>
+    Public Sub MainWritesTheHashOfTheSecretKeyAndPassphraseToUpDat()
+        Dim user As New FormUser()
+        user.OnForm(Of frmChangePass)(Sub(f)
+                                          f.txtpass2.Text = "longpass1"
+                                          f.txtpass3.Text = "longpass1"
+                                          f.cmdApply.PerformClick()
+                                      End Sub)
+        user.Run(AddressOf ModGeneral.Main)
+
+        Assert.StartsWith("Error:", user.Messages.First())
+        Assert.Equal("Uninstallation passphrase has been set.", user.Messages.Last())
+        Assert.Equal(Md5Hex(SECERT_KEY & "longpass1"), File.ReadAllText(BASE_FOLDER & "up.dat").Trim())
+    End Sub
+
+    <Fact>
+    Public Sub ApplyRefusesShortAndUnequalPassphrasesAndEscapeExits()
+        Dim user As New FormUser()
+        user.OnForm(Of frmChangePass)(Sub(f)
+                                          f.txtpass2.Text = "short"
+                                          f.txtpass3.Text = "short"
+                                          f.cmdApply.PerformClick()
+                                      End Sub)
+        user.OnForm(Of frmChangePass)(Sub(f)
+                                          f.txtpass2.Text = "longpass1"
+                                          f.txtpass3.Text = "longpass2"
+                                          f.cmdApply.PerformClick()
+                                      End Sub)
+        user.OnForm(Of frmChangePass)(Sub(f) Press(f.txtpass3, Keys.Escape))
+        user.Run(Sub()
+                     Call New frmChangePass().Show()
+                     Application.Run()
+                 End Sub)
+
+        Assert.Equal(2, user.Messages.Count)
+        Assert.Contains("too short", user.Messages(0))
+        Assert.Contains("not correct", user.Messages(1))
+        Assert.False(File.Exists(BASE_FOLDER & "up.dat"))
+    End Sub
+End Class
