@@ -70,8 +70,10 @@ Public Class FormUser
     Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
         For Each f As Form In OpenForms()
             If f.Visible AndAlso f.GetType().Name = "MessageBoxForm" Then
-                Messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                f.DialogResult = If(Replies.Count > 0, Replies.Dequeue(), DialogResult.OK)
+                If f.DialogResult = DialogResult.None Then
+                    Messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                    f.DialogResult = If(Replies.Count > 0, Replies.Dequeue(), DialogResult.OK)
+                End If
                 Return
             End If
         Next

@@ -205,7 +205,7 @@ err_handler:
     End Function
     Public Function IsWindowFolder(ByVal FileName As String) As Boolean
         Dim intleft As Integer = Len(UCase(Environment.GetEnvironmentVariable("WINDIR")))
-        If UCase(Environment.GetEnvironmentVariable("WINDIR")) = Left(UCase(FileName), intleft) Then
+        If intleft > 0 And UCase(Environment.GetEnvironmentVariable("WINDIR")) = Left(UCase(FileName), intleft) Then
             Return True
         Else
             Return False
@@ -213,7 +213,7 @@ err_handler:
     End Function
     Public Function IsProgramFolder(ByVal FileName As String) As Boolean
         Dim intleft As Integer = Len(UCase(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)))
-        If UCase(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)) = Left(UCase(FileName), intleft) Then
+        If intleft > 0 And UCase(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)) = Left(UCase(FileName), intleft) Then
             Return True
         Else
             Return False
@@ -384,4 +384,63 @@ err_handler:
             Exit Function
         End If
     End Function
+
+    Private Declare Function GetVolumeInformation Lib "kernel32" Alias "GetVolumeInformationA" (ByVal lpRootPathName As String, ByVal lpVolumeNameBuffer As String, ByVal nVolumeNameSize As Integer, ByRef lpVolumeSerialNumber As Integer, ByRef lpMaximumComponentLength As Integer, ByRef lpFileSystemFlags As Integer, ByVal lpFileSystemNameBuffer As String, ByVal nFileSystemNameSize As Integer) As Integer
+
+    ''' <summary>
+    ''' The serial number, in hex, of the volume the program runs from.
+    ''' </summary>
+    Public Function GetCurrVolumeSerialNumber() As String
+        Dim lSerial As Integer
+        GetVolumeInformation(Path.GetPathRoot(Application.StartupPath), Space(256), 256, lSerial, 0, 0, Space(256), 256)
+        Return Hex(lSerial)
+    End Function
+
+    ''' <summary>
+    ''' The key name of an INI line "key=value", or "" for any other line.
+    ''' </summary>
+    Private Function INIKeyName(ByVal szLine As String) As String
+        If InStr(szLine, "=") = 0 Then Return ""
+        Return Trim(Left(szLine, InStr(szLine, "=") - 1))
+    End Function
+
+    ''' <summary>
+    ''' The value of a key in a section of an INI file, or the default when the file, the section or
+    ''' the key is missing. Names are compared without regard to case.
+    ''' </summary>
+    Public Function ReadINI(ByVal szSection As String, ByVal szKey As String, ByVal szDefault As String, ByVal szFile As String) As String
+        If Not FileExists(szFile) Then Return szDefault
+        Dim inSection As Boolean = False
+        For Each szLine As String In File.ReadAllLines(szFile)
+            If Trim(szLine).StartsWith("[") Then
+                inSection = StrComp(Trim(szLine), "[" & szSection & "]", CompareMethod.Text) = 0
+            ElseIf inSection And StrComp(INIKeyName(szLine), szKey, CompareMethod.Text) = 0 Then
+                Return Trim(Mid(szLine, InStr(szLine, "=") + 1))
+            End If
+        Next
+        Return szDefault
+    End Function
+
+    ''' <summary>
+    ''' Sets a key in a section of an INI file, creating the file, the section or the key.
+    ''' </summary>
+    Public Sub WriteINI(ByVal szSection As String, ByVal szKey As String, ByVal szValue As String, ByVal szFile As String)
+        Dim lines As New List(Of String)
+        If FileExists(szFile) Then lines.AddRange(File.ReadAllLines(szFile))
+        Dim i As Integer = lines.FindIndex(Function(szLine) StrComp(Trim(szLine), "[" & szSection & "]", CompareMethod.Text) = 0)
+        If i < 0 Then
+            lines.Add("[" & szSection & "]")
+            i = lines.Count - 1
+        End If
+        i += 1
+        Do While i < lines.Count AndAlso Not Trim(lines(i)).StartsWith("[") AndAlso StrComp(INIKeyName(lines(i)), szKey, CompareMethod.Text) <> 0
+            i += 1
+        Loop
+        If i < lines.Count AndAlso Not Trim(lines(i)).StartsWith("[") Then
+            lines(i) = szKey & "=" & szValue
+        Else
+            lines.Insert(i, szKey & "=" & szValue)
+        End If
+        File.WriteAllLines(szFile, lines)
+    End Sub
 End Module

@@ -26,7 +26,7 @@ Module ModTrialPeriodRightClick
         End Try
     End Function
     Public Function trialCheckTrialPeriod() As Integer
-        Dim TrialDot As String = Day(DateTime.Now) & "/" & DateTime.Now.Month & "/" & DateTime.Now.Year
+        Dim TrialDot As String = DateTime.Now.Day & "/" & DateTime.Now.Month & "/" & DateTime.Now.Year
         Dim tmpData As String
         Dim CheckValue As Integer
         Dim trialData As String
@@ -366,7 +366,7 @@ Module ModTrialPeriodRightClick
             Dim DT_Current As String = Replace(DT_Format, "d", DateTime.Now.Day)
             DT_Current = Replace(DT_Current, "m", DateTime.Now.Month)
             DT_Current = Replace(DT_Current, "y", DateTime.Now.Year)
-            CheckTrialDate = DateDiff(DateInterval.Day, DT_Str, DT_Current)
+            CheckTrialDate = DateDiff(DateInterval.Day, CDate(DT_Str), CDate(DT_Current))
         Catch ex As Exception
             MsgBox(ex.Message)
             CheckTrialDate = 0
