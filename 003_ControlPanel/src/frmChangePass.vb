@@ -99,7 +99,7 @@ Public Class frmChangePass
             szBP = DigestStrToHexStr(szBP2)
             WriteINI("Security", "Pwd", szBP, ModGeneral.BASE_FOLDER & "bp.dat")
 
-            If Not FileExists(System.AppDomain.CurrentDomain.BaseDirectory & "\bp.dat") Then
+            If Not FileExists(ModGeneral.BASE_FOLDER & "bp.dat") Then
                 MsgBox(LoadAString(510), MsgBoxStyle.Information, LoadAString(307))
             Else
                 MsgBox(Replace(LoadAString(512), "%username", szUserName, 1, -1, CompareMethod.Text), MsgBoxStyle.Information, LoadAString(307))

@@ -331,7 +331,7 @@ err_handler:
             End If
         Next
     End Sub
-    Public Sub FileExecute(ByVal FileName As String, Optional ByVal para As String = "")
+    Public Function FileExecute(ByVal FileName As String, Optional ByVal para As String = "") As Integer
         Try
             Dim objProc As New Process
             objProc.StartInfo.FileName = FileName
@@ -342,7 +342,7 @@ err_handler:
             objProc.Start()
         Catch ex As Exception
         End Try
-    End Sub
+    End Function
 
     Public Sub ShowFrmNotice()
         boolProgress = False
