@@ -23,7 +23,7 @@ Public Class frmChangePass
     Private Const PROCESS_TERMINATE = &H1
     Private Const SYNCHRONIZE = &H100000
     Private Declare Function TerminateProcess Lib "kernel32" (ByVal hProcess As Integer, ByVal uExitCode As Integer) As Integer
-    Private Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As String) As Integer
+    Private Declare Function FindWindow Lib "user32" Alias "FindWindowA" (<System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpClassName As String, ByVal lpWindowName As String) As Integer
     Private Declare Function PostMessage Lib "user32" Alias "PostMessageA" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
     Private Const WM_CLOSE = &H10
     Private Declare Function GetWindowThreadProcessId Lib "user32" (ByVal hwnd As Integer, ByRef lpdwProcessId As Integer) As Integer
@@ -123,7 +123,7 @@ Public Class frmChangePass
             ' Entries for the product's own files are taken out of the hiding list here. Only
             ' sItem is lower-cased, so these entries match only when BASE_FOLDER is already lower
             ' case.
-            For i = 0 To itemsCount - 1
+            For i = itemsCount - 1 To 0 Step -1
                 If (m_ctrlHMFAx.GetItemFile(i, sItem) And m_ctrlHMFAx.GetItemState(i, isHidden)) Then
                     If isHidden Then
                         sState = "Hidden"
