@@ -2,6 +2,8 @@ namespace Hotkey
 {
 	internal static class ModGeneral
 	{
+		public static string BASE_FOLDER = @"c:\melsanor_mi\my.invisible\";
+
 		public static void Main()
 		{
 			// PrevInstance always returns false, so the window is opened on every start.

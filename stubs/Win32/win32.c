@@ -73,3 +73,15 @@ int ExitWindowsEx(unsigned int flags, unsigned int reason)
     fprintf(stderr, "ExitWindowsEx: %s%s requested (flags 0x%x)\n", how, (flags & 0x4) ? ", forced" : "", flags);
     return 1;
 }
+
+/* Reports the hotkey instead of registering it; no key press reaches the program here. */
+int RegisterHotKey(void *window, int id, unsigned int modifiers, unsigned int key)
+{
+    fprintf(stderr, "RegisterHotKey: id %d, modifiers %u, key 0x%X\n", id, modifiers, key);
+    return 1;
+}
+
+int UnregisterHotKey(void *window, int id)
+{
+    return 1;
+}
