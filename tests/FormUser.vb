@@ -5,12 +5,11 @@ Imports System.Threading
 
 ''' <summary>
 ''' Test helper that plays the user: it runs program code on the UI thread, answers each message
-''' box in turn (OK unless a reply is queued) and records its text, and acts on the program's
-''' windows in the order the test queues the actions.
+''' box with OK and records its text, and acts on the program's windows in the order the test
+''' queues the actions.
 ''' </summary>
 Public Class FormUser
     Public ReadOnly Messages As New List(Of String)
-    Private ReadOnly Replies As New Queue(Of DialogResult)
     Private ReadOnly Steps As New Queue(Of KeyValuePair(Of Type, Action(Of Form)))
 
     ' All tests share one UI thread: Mono's Application.Exit posts its quit message to the first one.
@@ -27,11 +26,6 @@ Public Class FormUser
         ui.SetApartmentState(ApartmentState.STA)
         ui.Start()
         Return ui
-    End Function
-
-    Public Function Reply(ByVal result As DialogResult) As FormUser
-        Replies.Enqueue(result)
-        Return Me
     End Function
 
     Public Function OnForm(Of T As Form)(ByVal act As Action(Of T)) As FormUser
@@ -72,7 +66,7 @@ Public Class FormUser
             If f.Visible AndAlso f.GetType().Name = "MessageBoxForm" Then
                 If f.DialogResult = DialogResult.None Then
                     Messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                    f.DialogResult = If(Replies.Count > 0, Replies.Dequeue(), DialogResult.OK)
+                    f.DialogResult = DialogResult.OK
                 End If
                 Return
             End If
