@@ -134,6 +134,7 @@ Module ModGeneral
             FileExecute = myProc.ExitCode
         Catch ex As Exception
             MessageBox.Show("Error: " + ex.Message)
+            FileExecute = 1
         End Try
     End Function
 End Module

@@ -17,19 +17,43 @@ Public Class PreinstallTests
         GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {New KeyEventArgs(key)})
     End Sub
 
+    ''' <summary>
+    ''' Shows the passphrase window as Main does once the hiding engine is registered.
+    ''' </summary>
+    Private Shared Sub ShowPassphraseWindow()
+        Call New frmChangePass().Show()
+        Application.Run()
+    End Sub
+
     <Fact>
-    Public Sub MainWritesTheHashOfTheSecretKeyAndPassphraseToUpDat()
+    Public Sub ApplyWritesTheHashOfTheSecretKeyAndPassphraseToUpDat()
         Dim user As New FormUser()
         user.OnForm(Of frmChangePass)(Sub(f)
                                           f.txtpass2.Text = "longpass1"
                                           f.txtpass3.Text = "longpass1"
                                           f.cmdApply.PerformClick()
                                       End Sub)
-        user.Run(AddressOf ModGeneral.Main)
+        user.Run(AddressOf ShowPassphraseWindow)
 
-        Assert.StartsWith("Error:", user.Messages.First())
-        Assert.Equal("Uninstallation passphrase has been set.", user.Messages.Last())
+        Assert.Equal({"Uninstallation passphrase has been set."}, user.Messages)
         Assert.Equal(Md5Hex(SECERT_KEY & "longpass1"), File.ReadAllText(BASE_FOLDER & "up.dat").Trim())
+    End Sub
+
+    <Fact>
+    Public Sub MainStopsBeforeThePassphraseWhenTheEngineCannotBeRegistered()
+        ' The registration tool is not in the product folder, so it can't start.
+        Dim user As New FormUser()
+        user.Run(Sub()
+                     ModGeneral.Main()
+                     ' Each of Main's two Application.Exit calls ends a message loop of this thread.
+                     Application.Run()
+                     Application.Run()
+                 End Sub, 20)
+
+        Assert.Equal(2, user.Messages.Count)
+        Assert.StartsWith("Error:", user.Messages(0))
+        Assert.Equal("Abnormal program termination. Installer exit now.", user.Messages(1))
+        Assert.False(File.Exists(BASE_FOLDER & "up.dat"))
     End Sub
 
     <Fact>
@@ -46,10 +70,7 @@ Public Class PreinstallTests
                                           f.cmdApply.PerformClick()
                                       End Sub)
         user.OnForm(Of frmChangePass)(Sub(f) Press(f.txtpass3, Keys.Escape))
-        user.Run(Sub()
-                     Call New frmChangePass().Show()
-                     Application.Run()
-                 End Sub)
+        user.Run(AddressOf ShowPassphraseWindow)
 
         Assert.Equal(2, user.Messages.Count)
         Assert.Contains("too short", user.Messages(0))

@@ -51,12 +51,23 @@ Public Class PostinstallTests
         user.OnForm(Of frmChangePass)(Sub(f) Apply(f, PASSPHRASE))
         Start(user, own.Take(3).Concat(users).Concat(own.Skip(3)).ToArray())
 
-        Assert.Equal(3, user.Messages.Count)
+        ' The tool that unregisters the engine can't start here, so the uninstallation stops there.
+        Assert.Equal(2, user.Messages.Count)
         Assert.StartsWith("Error:", user.Messages(0))
-        Assert.StartsWith("Error:", user.Messages(1))
-        Assert.StartsWith("MelsaNor my.invisible requires system need to restart", user.Messages(2))
+        Assert.Equal("Abnormal program termination. Installer exit now.", user.Messages(1))
         Assert.Equal(String.Concat(users.Select(Function(item) "I" & vbTab & "1" & vbTab & item & vbLf)), Work.HiddenItems())
-        Assert.Equal({Work.Product("HMFAx.dll")}, ProductFiles.Concat({"setting.xml", "langfile0409.resx", "lic0409.resx"}).Select(AddressOf Work.Product).Where(AddressOf File.Exists))
+        Assert.True(ProductFiles.Select(AddressOf Work.Product).All(AddressOf File.Exists))
+        Assert.NotNull(Registry.LocalMachine.OpenSubKey(WINDOWS_KEY & "Uninstall\my.invisible"))
+
+        ' Without the engine's file there is nothing to unregister.
+        File.Delete(Work.Product("HMFAx.dll"))
+        user = New FormUser()
+        user.OnForm(Of frmChangePass)(Sub(f) Apply(f, PASSPHRASE))
+        Start(user)
+
+        Assert.Equal(1, user.Messages.Count)
+        Assert.StartsWith("MelsaNor my.invisible requires system need to restart", user.Messages(0))
+        Assert.Empty(ProductFiles.Concat({"setting.xml", "langfile0409.resx", "lic0409.resx"}).Select(AddressOf Work.Product).Where(AddressOf File.Exists))
         Assert.False(File.Exists(LINK))
         Assert.Null(Registry.LocalMachine.OpenSubKey(WINDOWS_KEY & "Uninstall\my.invisible"))
         Assert.Equal("C:\CleanTrack.exe", Registry.LocalMachine.OpenSubKey(WINDOWS_KEY & "RunOnce").GetValue("my.invisible"))
