@@ -41,6 +41,7 @@ Public Class frmChangePass
         If Not FileExists(ModGeneral.BASE_FOLDER & "bp.dat") Then
             MsgBox(LoadAString(513), MsgBoxStyle.Information, LoadAString(309))
             Me.txtpass1.Focus()
+            Exit Sub
         End If
         m_ctrlHMFAx.EnableHiding()
         Dim szBP As String

@@ -235,8 +235,8 @@ Public Class frmSettings
 
             'Save XML Content 
             iFileNumber = FreeFile()
-            FileOpen(iFileNumber, szFile, OpenMode.Binary, OpenAccess.Write)
-            FilePut(iFileNumber, szXMLString)
+            FileOpen(iFileNumber, szFile, OpenMode.Output)
+            Print(iFileNumber, szXMLString)
             FileClose(iFileNumber)
 
             UpdateXMLSetting = True

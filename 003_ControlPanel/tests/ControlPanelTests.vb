@@ -102,6 +102,10 @@ Public Class ControlPanelTests
         Assert.Contains("<Hotkey3>K</Hotkey3>", File.ReadAllText(Work.Product("setting.xml")))
         Assert.Contains("<Stealth>0</Stealth>", File.ReadAllText(Work.Product("setting.xml")))
         Assert.DoesNotContain(LINK, Work.HiddenItems())
+
+        ' Shorter keys leave nothing of the longer file behind.
+        Start(New FormUser().OnForm(Of frmSettings)(Sub(f) Choose(f, "ALT", "F5", "")), "/settings")
+        Assert.Equal(original.Replace(">WIN<", ">ALT<"), File.ReadAllText(Work.Product("setting.xml")))
     End Sub
 
     <Fact>
