@@ -112,6 +112,7 @@ Module ModGeneral
 
             End If
         Catch ex As System.Exception
+            MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             KillLicense()
             KillLibraryA()
             frmProgress.Close()
@@ -201,6 +202,7 @@ err_handler:
             IsFile = True
             If GetAttr(sPathName) And vbDirectory Then IsFile = False
         Catch ex As System.Exception
+            IsFile = False
         End Try
     End Function
     Public Function IsWindowFolder(ByVal FileName As String) As Boolean
@@ -341,6 +343,7 @@ err_handler:
             End If
             objProc.Start()
         Catch ex As Exception
+            FileExecute = 1
         End Try
     End Function
 

@@ -7,9 +7,11 @@ Module ModHideTextInPic
     ''' bytes 8, 16, ... 96. Characters beyond that capacity are dropped.
     ''' </summary>
     Public Function HideTextToPic(ByVal OriginalPicPath As String, ByVal DestPicPath As String, ByVal strToHide As String)
+        Dim fsSource As FileStream = Nothing
+        Dim fsDest As FileStream = Nothing
         Try
-            Dim fsSource As New FileStream(OriginalPicPath, FileMode.Open, FileAccess.Read)
-            Dim fsDest As New FileStream(DestPicPath, FileMode.OpenOrCreate)
+            fsSource = New FileStream(OriginalPicPath, FileMode.Open, FileAccess.Read)
+            fsDest = New FileStream(DestPicPath, FileMode.Create)
             Dim br As BinaryReader = New BinaryReader(fsSource)
             Dim bw As BinaryWriter = New BinaryWriter(fsDest)
             Dim b As Byte = Nothing
@@ -37,6 +39,10 @@ Module ModHideTextInPic
             bw.Close()
             fsDest.Close()
         Catch ex As Exception
+            MsgBox(ex.Message)
+        Finally
+            If fsSource IsNot Nothing Then fsSource.Close()
+            If fsDest IsNot Nothing Then fsDest.Close()
         End Try
     End Function
     ''' <summary>
@@ -45,8 +51,9 @@ Module ModHideTextInPic
     ''' those four digits count toward it.
     ''' </summary>
     Public Function GetTextFromPic(ByVal PicPath As String) As String
+        Dim fsImage As FileStream = Nothing
         Try
-            Dim fsImage As New FileStream(PicPath, FileMode.Open)
+            fsImage = New FileStream(PicPath, FileMode.Open)
             Dim br As BinaryReader = New BinaryReader(fsImage)
             Dim b As Byte = Nothing
             Dim strExtracted As [String] = ""
@@ -62,7 +69,7 @@ Module ModHideTextInPic
                     If counter <= CountLength Then
                         strExtracted = strExtracted & br.ReadChar()
                         counter += 1
-                        i += 1
+                        i += Encoding.UTF8.GetByteCount(Right(strExtracted, 1))
                         If counter = 4 Then
                             If IsDigit(strExtracted) = True Then
                                 CountLength = CInt(strExtracted)
@@ -76,6 +83,9 @@ Module ModHideTextInPic
             fsImage.Close()
             GetTextFromPic = strExtracted
         Catch ex As Exception
+            MsgBox(ex.Message)
+        Finally
+            If fsImage IsNot Nothing Then fsImage.Close()
         End Try
     End Function
     ''' <summary>

@@ -70,6 +70,26 @@ Public Class MelsaNorTests
     End Sub
 
     <Fact>
+    Public Sub TextHiddenInAPictureIsReadBackAndAMissingPictureIsReported()
+        Dim picture As String = Work.NewFile("picture.bmp", New String("p"c, 200))
+        Dim marked As String = Path.Combine(Work.Folder, "marked.bmp")
+        Dim missing As String = Path.Combine(Work.Folder, "missing.bmp")
+        Dim read As String = Nothing
+        Dim user As New FormUser()
+        user.Run(Sub()
+                     HideTextToPic(picture, marked, "0006" & ChrW(233) & "abcdef")
+                     read = GetTextFromPic(marked)
+                     HideTextToPic(missing, marked, "0006")
+                     GetTextFromPic(missing)
+                 End Sub)
+
+        Assert.Equal("0006" & ChrW(233) & "ab", read)
+        Assert.Equal(3, user.Messages.Count)
+        Assert.Contains("missing.bmp", user.Messages(1))
+        Assert.Contains("missing.bmp", user.Messages(2))
+    End Sub
+
+    <Fact>
     Public Sub RefusedFoldersAreTheProductsOwnAndThoseOfWindows()
         Assert.True(IsSelfFolder("C:\MelsaNor_MI\my.invisible\up.dat"))
         Assert.True(IsMelsaNorFolder("D:\melsanor program\x.txt"))
