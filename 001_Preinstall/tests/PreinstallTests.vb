@@ -13,6 +13,12 @@ Public Class PreinstallTests
         Return String.Concat(MD5.Create().ComputeHash(Encoding.Default.GetBytes(text)).Select(Function(b) b.ToString("x2")))
     End Function
 
+    Private Shared Sub Apply(ByVal f As frmChangePass, ByVal passphrase As String, ByVal confirmation As String)
+        f.txtpass2.Text = passphrase
+        f.txtpass3.Text = confirmation
+        f.cmdApply.PerformClick()
+    End Sub
+
     Private Shared Sub Press(ByVal target As Control, ByVal key As Keys)
         GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {New KeyEventArgs(key)})
     End Sub
@@ -28,11 +34,7 @@ Public Class PreinstallTests
     <Fact>
     Public Sub ApplyWritesTheHashOfTheSecretKeyAndPassphraseToUpDat()
         Dim user As New FormUser()
-        user.OnForm(Of frmChangePass)(Sub(f)
-                                          f.txtpass2.Text = "longpass1"
-                                          f.txtpass3.Text = "longpass1"
-                                          f.cmdApply.PerformClick()
-                                      End Sub)
+        user.OnForm(Of frmChangePass)(Sub(f) Apply(f, "longpass1", "longpass1"))
         user.Run(AddressOf ShowPassphraseWindow)
 
         Assert.Equal({"Uninstallation passphrase has been set."}, user.Messages)
@@ -59,16 +61,8 @@ Public Class PreinstallTests
     <Fact>
     Public Sub ApplyRefusesShortAndUnequalPassphrasesAndEscapeExits()
         Dim user As New FormUser()
-        user.OnForm(Of frmChangePass)(Sub(f)
-                                          f.txtpass2.Text = "short"
-                                          f.txtpass3.Text = "short"
-                                          f.cmdApply.PerformClick()
-                                      End Sub)
-        user.OnForm(Of frmChangePass)(Sub(f)
-                                          f.txtpass2.Text = "longpass1"
-                                          f.txtpass3.Text = "longpass2"
-                                          f.cmdApply.PerformClick()
-                                      End Sub)
+        user.OnForm(Of frmChangePass)(Sub(f) Apply(f, "short", "short"))
+        user.OnForm(Of frmChangePass)(Sub(f) Apply(f, "longpass1", "longpass2"))
         user.OnForm(Of frmChangePass)(Sub(f) Press(f.txtpass3, Keys.Escape))
         user.Run(AddressOf ShowPassphraseWindow)
 
