@@ -32,16 +32,16 @@ Public Class frmChangePass
                 Exit Sub
             End If
 
-            Dim SourString, TragString As String
+            Dim SourceString, TargetString As String
 
-            SourString = ModEncoder.SECERT_KEY + Trim(Me.txtpass2.Text)
+            SourceString = ModEncoder.SECRET_KEY + Trim(Me.txtpass2.Text)
 
-            TragString = DigestStrToHexStr(SourString)
+            TargetString = DigestStrToHexStr(SourceString)
 
             Dim oWrite As StreamWriter
             oWrite = File.CreateText(BASE_FOLDER + "up.dat")
 
-            oWrite.WriteLine(TragString)
+            oWrite.WriteLine(TargetString)
 
             oWrite.Close()
 

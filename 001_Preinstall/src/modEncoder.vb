@@ -7,11 +7,11 @@ Module ModEncoder
     Private Const SEE_MASK_INVOKEIDLIST As Integer = &HC
     Public Const ST_NEW_FOLDER As String = "MelsaNorProgram"
     Public Const ST_OLD_FOLDER As String = "Program"
-    Public Const ST_NEW_LUNCHPAD As String = "MelsaNor Launchpad.exe"
-    Public Const ST_OLD_LUNCHPAD As String = "Launchpad.exe"
+    Public Const ST_NEW_LAUNCHPAD As String = "MelsaNor Launchpad.exe"
+    Public Const ST_OLD_LAUNCHPAD As String = "Launchpad.exe"
 
     Public ListViewFile As New ArrayList
-    Public SECERT_KEY As String = "YOUR_SECRET_KEY"
+    Public SECRET_KEY As String = "YOUR_SECRET_KEY"
 
     Private Declare Auto Function ShellExecuteEX Lib "shell32.dll" Alias "ShellExecuteEx" (ByVal SEI As SHELLEXECUTEINFO) As Integer
 

@@ -38,7 +38,7 @@ Public Class PreinstallTests
         user.Run(AddressOf ShowPassphraseWindow)
 
         Assert.Equal({"Uninstallation passphrase has been set."}, user.Messages)
-        Assert.Equal(Md5Hex(SECERT_KEY & "longpass1"), File.ReadAllText(BASE_FOLDER & "up.dat").Trim())
+        Assert.Equal(Md5Hex(SECRET_KEY & "longpass1"), File.ReadAllText(BASE_FOLDER & "up.dat").Trim())
     End Sub
 
     <Fact>

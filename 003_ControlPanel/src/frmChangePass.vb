@@ -94,9 +94,9 @@ Public Class frmChangePass
             Exit Sub
         End If
         szBP = ReadINI("Security", "Pwd", "", ModGeneral.BASE_FOLDER & "bp.dat")
-        If DigestStrToHexStr(SECERT_KEY & Trim(txtpass1.Text)) = szBP Then
+        If DigestStrToHexStr(SECRET_KEY & Trim(txtpass1.Text)) = szBP Then
 
-            szBP2 = SECERT_KEY & Trim(txtpass2.Text)
+            szBP2 = SECRET_KEY & Trim(txtpass2.Text)
             szBP = DigestStrToHexStr(szBP2)
             WriteINI("Security", "Pwd", szBP, ModGeneral.BASE_FOLDER & "bp.dat")
 

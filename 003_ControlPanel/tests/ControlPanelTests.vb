@@ -9,7 +9,7 @@ Public Class ControlPanelTests
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Work.Folder)
         ' Product code runs on the UI thread only, as Mono's forms need.
         Call New FormUser().Run(Sub()
-                                    WriteINI("Security", "Pwd", DigestStrToHexStr(SECERT_KEY & PASSPHRASE), BASE_FOLDER & "bp.dat")
+                                    WriteINI("Security", "Pwd", DigestStrToHexStr(SECRET_KEY & PASSPHRASE), BASE_FOLDER & "bp.dat")
                                     szLangid = "0409"
                                     InitLibraryA()
                                     InitLicense()
@@ -55,7 +55,7 @@ Public Class ControlPanelTests
         Start(user, "/passphrase")
 
         Assert.Equal({Replace(LoadAString(530), "%username", "User"), Replace(LoadAString(512), "%username", "User")}, user.Messages)
-        Assert.Equal(DigestStrToHexStr(SECERT_KEY & "passphrase-b"), StoredPassphrase())
+        Assert.Equal(DigestStrToHexStr(SECRET_KEY & "passphrase-b"), StoredPassphrase())
     End Sub
 
     <Fact>

@@ -34,9 +34,9 @@ Public Class frmChangePass
             txtpass2.Focus()
             Exit Sub
         End If
-        ' The same trimmed text that passed the length check is hashed. SECERT_KEY is put in front
+        ' The same trimmed text that passed the length check is hashed. SECRET_KEY is put in front
         ' of it, so up.dat must have been written with the same prefix.
-        Dim spass As String = SECERT_KEY & Trim(txtpass2.Text)
+        Dim spass As String = SECRET_KEY & Trim(txtpass2.Text)
         Dim enpass As String = DigestStrToHexStr(spass)
         Dim objStreamReader As StreamReader
         ' This runs before the Try, so a missing or unreadable up.dat raises an error that the

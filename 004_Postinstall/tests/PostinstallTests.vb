@@ -17,7 +17,7 @@ Public Class PostinstallTests
         For Each name As String In ProductFiles
             File.WriteAllText(Work.Product(name), "")
         Next
-        File.WriteAllText(Work.Product("up.dat"), DigestStrToHexStr(SECERT_KEY & PASSPHRASE) & vbCrLf)
+        File.WriteAllText(Work.Product("up.dat"), DigestStrToHexStr(SECRET_KEY & PASSPHRASE) & vbCrLf)
         Work.NewFile(LINK, "")
         Registry.LocalMachine.CreateSubKey(WINDOWS_KEY & "Uninstall\my.invisible").Close()
         Registry.LocalMachine.CreateSubKey(WINDOWS_KEY & "RunOnce").Close()

@@ -95,9 +95,9 @@ Public Class frmLogin
             Else
                 passwd = ReadINI("Security", "Pwd", "", BASE_FOLDER & "bp.dat")
 
-                If DigestStrToHexStr(ModEncoder.SECERT_KEY & Trim(txtpass.Text)) = passwd Then
-                    mypass = ModEncoder.SECERT_KEY & Trim(txtpass.Text)
-                    sharepass = ModEncoder.SECERT_KEY
+                If DigestStrToHexStr(ModEncoder.SECRET_KEY & Trim(txtpass.Text)) = passwd Then
+                    mypass = ModEncoder.SECRET_KEY & Trim(txtpass.Text)
+                    sharepass = ModEncoder.SECRET_KEY
 
                     System.Threading.Thread.Sleep(1000)
 

@@ -3,7 +3,7 @@ Public Class MelsaNorTests
     Private ReadOnly Work As New WorkingFolder()
 
     Public Sub New()
-        File.WriteAllText(Work.Product("bp.dat"), "[Security]" & vbCrLf & "Pwd=" & DigestStrToHexStr(SECERT_KEY & PASSPHRASE) & vbCrLf)
+        File.WriteAllText(Work.Product("bp.dat"), "[Security]" & vbCrLf & "Pwd=" & DigestStrToHexStr(SECRET_KEY & PASSPHRASE) & vbCrLf)
         ' The expected messages, from the same string table.
         BASE_FOLDER = WorkingFolder.Bin & "/"
         szLangid = "0409"
@@ -30,7 +30,7 @@ Public Class MelsaNorTests
         Assert.Contains(vbTab & Path.Combine(Work.Folder, "docs/sub") & vbLf, Work.HiddenItems())
         Assert.NotEqual("first", File.ReadAllText(plain & ".sec"))
         Dim crypt As New clsEncDec()
-        crypt.EncryptOrDecryptFile(plain & ".sec", plain, crypt.CreateKey(SECERT_KEY & PASSPHRASE), crypt.CreateIV("YOUR_IV_PASSPHRASE"), clsEncDec.CryptoAction.ActionDecrypt)
+        crypt.EncryptOrDecryptFile(plain & ".sec", plain, crypt.CreateKey(SECRET_KEY & PASSPHRASE), crypt.CreateIV("YOUR_IV_PASSPHRASE"), clsEncDec.CryptoAction.ActionDecrypt)
         Assert.Equal("first", File.ReadAllText(plain))
 
         Assert.Contains(LoadAString(321), Start(PASSPHRASE, plain))
