@@ -19,14 +19,14 @@ Module ModGeneral
 
             Dim lReturn As Integer
                 If Environment.OSVersion.Version.Major >= 6 Then
-                    lReturn = FileExecute(Chr(34) & BASE_FOLDER & "elevate.exe" & Chr(34), " -wait " & Chr(34) & BASE_FOLDER & "reghmf.exe" & Chr(34) & " /i:9BAAC111-4FA8-4976-B665-25A16CF209AF HMFAx.dll /s")
+                    lReturn = FileExecute(ControlChars.Quote & BASE_FOLDER & "elevate.exe" & ControlChars.Quote, " -wait " & ControlChars.Quote & BASE_FOLDER & "reghmf.exe" & ControlChars.Quote & " /i:9BAAC111-4FA8-4976-B665-25A16CF209AF HMFAx.dll /s")
                     If lReturn > 0 Then
                         MessageBox.Show("Abnormal program termination. Installer exit now.", "MelsaNor my.invisible", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         System.Windows.Forms.Application.Exit()
                         Exit Sub
                     End If
                 Else
-                    lReturn = FileExecute("regsvr32", " /i:9BAAC111-4FA8-4976-B665-25A16CF209AF " & Chr(34) + BASE_FOLDER + "HMFAx.dll" + Chr(34) & " /s")
+                    lReturn = FileExecute("regsvr32", " /i:9BAAC111-4FA8-4976-B665-25A16CF209AF " & ControlChars.Quote + BASE_FOLDER + "HMFAx.dll" + ControlChars.Quote & " /s")
                     If lReturn > 0 Then
                         MessageBox.Show("Abnormal program termination. Installer exit now.", "MelsaNor my.invisible", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         System.Windows.Forms.Application.Exit()

@@ -28,7 +28,7 @@ Module ModControlPanel
             Case "/settings"
                 frm = New frmSettings()
             Case Else
-                szCommandLine = Replace(Trim(Replace(Environment.CommandLine, Application.ExecutablePath, "", , , CompareMethod.Text)), Chr(34), "")
+                szCommandLine = Replace(Trim(Replace(Environment.CommandLine, Application.ExecutablePath, "", , , CompareMethod.Text)), ControlChars.Quote, "")
                 frm = New frmreminder()
         End Select
         frm.Show()

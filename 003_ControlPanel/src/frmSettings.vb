@@ -191,7 +191,7 @@ Public Class frmSettings
             FileGet(iFileNumber, szXMLString)
 
             'Replace <Stealth>...</Stealth> settings
-            ToPos = InStr(1, szXMLString, "<Stealth>0</Stealth>", 1)
+            ToPos = InStr(1, szXMLString, "<Stealth>0</Stealth>", CompareMethod.Text)
             If ToPos > 0 Then
                 szXMLString = Replace(szXMLString, "<Stealth>0</Stealth>", "<Stealth>" & dwMode & "</Stealth>", 1, -1, CompareMethod.Text)
             Else
@@ -199,9 +199,9 @@ Public Class frmSettings
             End If
 
             'Replace <Hotkey1>...</Hotkey1> setting 
-            ToPos = InStr(1, szXMLString, "<Hotkey1>", 1)
+            ToPos = InStr(1, szXMLString, "<Hotkey1>", CompareMethod.Text)
             If ToPos > 0 Then
-                i = InStr(ToPos, szXMLString, "</Hotkey1>", 1)
+                i = InStr(ToPos, szXMLString, "</Hotkey1>", CompareMethod.Text)
                 'Replace following string within position of ToPos 
                 If ToPos > 0 Then
                     ' Text before the opening tag and from the closing tag on is kept. For
@@ -212,18 +212,18 @@ Public Class frmSettings
             End If
 
             'Replace <Hotkey2>...</Hotkey2> setting 
-            ToPos = InStr(1, szXMLString, "<Hotkey2>", 1)
+            ToPos = InStr(1, szXMLString, "<Hotkey2>", CompareMethod.Text)
             If ToPos > 0 Then
-                i = InStr(ToPos, szXMLString, "</Hotkey2>", 1)
+                i = InStr(ToPos, szXMLString, "</Hotkey2>", CompareMethod.Text)
                 'Replace following string within position of ToPos 
                 If ToPos > 0 Then
                     szXMLString = Strings.Left(szXMLString, ToPos - 1) & "<Hotkey2>" & szHotkey2 & Strings.Right(szXMLString, Len(szXMLString) - i + 1)
                 End If
             End If
             'Replace <Hotkey3>...</Hotkey3> setting 
-            ToPos = InStr(1, szXMLString, "<Hotkey3>", 1)
+            ToPos = InStr(1, szXMLString, "<Hotkey3>", CompareMethod.Text)
             If ToPos > 0 Then
-                i = InStr(ToPos, szXMLString, "</Hotkey3>", 1)
+                i = InStr(ToPos, szXMLString, "</Hotkey3>", CompareMethod.Text)
                 'Replace following string within position of ToPos 
                 If ToPos > 0 Then
                     szXMLString = Strings.Left(szXMLString, ToPos - 1) & "<Hotkey3>" & szHotkey3 & Strings.Right(szXMLString, Len(szXMLString) - i + 1)

@@ -45,7 +45,7 @@ Public Class frmChangePass
         Dim encryptedData As String = objStreamReader.ReadToEnd().Trim()
         objStreamReader.Close()
         If StrComp(enpass, encryptedData) <> 0 Then
-            MsgBox("Wrong Passphrase. Please enter correct passphrase again.", 48, "Wrong passphrase")
+            MsgBox("Wrong Passphrase. Please enter correct passphrase again.", MsgBoxStyle.Exclamation, "Wrong passphrase")
             txtpass2.Clear()
             txtpass2.Focus()
             Exit Sub
