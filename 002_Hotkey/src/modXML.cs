@@ -1,6 +1,3 @@
-using Microsoft.VisualBasic;
-using Microsoft.VisualBasic.CompilerServices;
-
 namespace Hotkey
 {
 	internal static class modXML
@@ -8,7 +5,6 @@ namespace Hotkey
 		public static string ReadXMLSetting(string szFileName, string szNode, string szDefault)
 		{
 			System.Xml.XmlTextReader xReader = null;
-			string ReadXMLSetting;
 			try
 			{
 				xReader = new System.Xml.XmlTextReader(szFileName);
@@ -21,7 +17,7 @@ namespace Hotkey
 					{
 						case System.Xml.XmlNodeType.Element:
 							// Tag names are compared case-insensitively; the first match wins.
-							if (StringType.StrCmp(Strings.LCase(xReader.Name), Strings.LCase(szNode), false) == 0)
+							if (xReader.Name.ToLower() == szNode.ToLower())
 							{
 								// The text node right after the opening tag is read, so an empty
 								// or nested element yields the value of whatever node follows.
@@ -35,7 +31,7 @@ namespace Hotkey
 				}
 
 				// Reached only when no matching element was found.
-				ReadXMLSetting = szDefault;
+				return szDefault;
 			}
 			finally
 			{
@@ -44,12 +40,10 @@ namespace Hotkey
 					xReader.Close();
 				}
 			}
-			return ReadXMLSetting;
 		}
 
 		public static object WriteXMLSetting(string szFileName, string szNode, string szValue)
 		{
-			object functionReturnValue;
 			try
 			{
 				System.Xml.XmlDocument xdoc = new System.Xml.XmlDocument();
@@ -65,12 +59,11 @@ namespace Hotkey
 				// The loaded file is saved back unchanged apart from whitespace handling.
 				xdoc.PreserveWhitespace = true;
 				xdoc.Save(szFileName);
-				functionReturnValue = true;
+				return true;
 			}
 			finally
 			{
 			}
-			return functionReturnValue;
 		}
 	}
 }
