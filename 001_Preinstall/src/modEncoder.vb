@@ -41,7 +41,7 @@ Module ModEncoder
     Sub Check_Process(ByVal filename As String)
         Dim p() As Process
         Dim i As Integer
-        p = Process.GetProcesses(Environment.MachineName.ToString())
+        p = Process.GetProcesses(Environment.MachineName)
         For i = 0 To UBound(p)
             If (filename = p(i).ProcessName.ToUpper()) Then
                 p(i).Kill()

@@ -56,9 +56,8 @@ Module ModGeneral
         Dim hexString As String = ""
         Dim mByte As Byte
         Dim byteSourceText As Byte() = Encoding.Default.GetBytes(SourceString)
-        Dim byteHash As Byte()
         Dim md5 As MD5CryptoServiceProvider = New MD5CryptoServiceProvider()
-        byteHash = md5.TransformFinalBlock(byteSourceText, 0, byteSourceText.Length)
+        md5.TransformFinalBlock(byteSourceText, 0, byteSourceText.Length)
         For Each mByte In md5.Hash
             hexString += Convert.ToString(mByte, 16).PadLeft(2, "0"c)
         Next mByte
@@ -113,7 +112,7 @@ Module ModGeneral
     Sub Check_Process(ByVal filename As String)
         Dim p() As Process
         Dim i As Integer
-        p = Process.GetProcesses(Environment.MachineName.ToString())
+        p = Process.GetProcesses(Environment.MachineName)
         For i = 0 To UBound(p)
             If (filename = p(i).ProcessName.ToUpper()) Then
                 p(i).Kill()

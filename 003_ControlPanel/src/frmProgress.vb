@@ -16,7 +16,6 @@ Public Class frmProgress
             lbcaption.Text = Replace(LoadAString(500), "%username", szUserName, , , CompareMethod.Text)
         End If
         Dim labelArray(-1) As String
-        Dim xy, kk As Integer
         ReDim Preserve labelArray(0)
         labelArray(0) = "lbcaption"
         System.Array.Resize(labelArray, labelArray.Length + 1)

@@ -258,7 +258,6 @@ Public Class frmSettings
         Dim lPrcsID As Integer
         Dim lPrcsHwnd As Integer
         Dim lHProcess As Integer
-        Dim retVal As Integer
 
         ' With no class name, FindWindow matches on the exact window title, including the leading
         ' space the callers pass.

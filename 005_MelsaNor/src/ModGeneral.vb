@@ -159,12 +159,11 @@ err_handler:
     Public Function DigestStrToHexStr(ByVal SourceString As String) As String
         Dim MyByte As Byte
         Dim BytSource As Byte()
-        Dim ByteDestination As Byte()
         Dim StrDestination As String
         Dim MyMD5 As MD5CryptoServiceProvider = _
           New MD5CryptoServiceProvider()
         BytSource = System.Text.Encoding.Default.GetBytes(SourceString)
-        ByteDestination = MyMD5.TransformFinalBlock _
+        MyMD5.TransformFinalBlock _
           (BytSource, 0, BytSource.Length)
         For Each MyByte In MyMD5.Hash
             StrDestination += _
@@ -326,7 +325,7 @@ err_handler:
     ''' must be passed in upper case without an extension.
     ''' </summary>
     Public Sub Check_Process(ByVal filename As String)
-        Dim processList As Process() = Process.GetProcesses(System.Environment.MachineName.ToString())
+        Dim processList As Process() = Process.GetProcesses(System.Environment.MachineName)
         For i As Integer = 0 To UBound(processList)
             If filename = processList(i).ProcessName.ToUpper Then
                 processList(i).Kill()

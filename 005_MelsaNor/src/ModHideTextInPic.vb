@@ -56,7 +56,7 @@ Module ModHideTextInPic
             fsImage = New FileStream(PicPath, FileMode.Open)
             Dim br As BinaryReader = New BinaryReader(fsImage)
             Dim b As Byte = Nothing
-            Dim strExtracted As [String] = ""
+            Dim strExtracted As String = ""
             Dim lb As Long = fsImage.Length
             Dim ibit As Integer = 1
             Dim counter As Integer = 0

@@ -277,9 +277,6 @@ Public Class frmLogin
 
     Private Sub HideAllFiles()
         Dim szFile As String
-        Dim lIdx As Long
-        Dim sFullPath As String
-        Dim bState As Boolean
 
         'enable hiding
         m_ctrlHMFAx.EnableHiding()
@@ -352,8 +349,6 @@ Public Class frmLogin
         Dim szFile As String
         Dim lIdx As Long
         Dim lCount As Long
-        Dim sFullPath As String
-        Dim bState As Boolean
 
         'enable hiding
         m_ctrlHMFAx.EnableHiding()
@@ -410,9 +405,6 @@ Public Class frmLogin
 
     Private Sub hideFiles()
         Dim szFile As String
-        Dim lIdx As Long
-        Dim sFullPath As String
-        Dim bState As Boolean
 
         'enable hiding
         m_ctrlHMFAx.EnableHiding()
@@ -537,9 +529,6 @@ Public Class frmLogin
 
     Private Sub addApp()
         Dim szFile As String
-        Dim lIdx As Long
-        Dim sFullPath As String
-        Dim bState As Boolean
 
         'enable hiding
         m_ctrlHMFAx.EnableHiding()

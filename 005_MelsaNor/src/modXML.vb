@@ -3,8 +3,6 @@ Imports System.Xml
 Module modXML
     Public Function ReadXMLSetting(ByVal szFileName As String, ByVal szNode As String, ByVal szDefault As String) As String
         Dim objReader As XmlTextReader = Nothing
-        Dim h As XmlNodeType
-        Dim retSz As String = ""
 
         Try
             objReader = New XmlTextReader(szFileName)
@@ -12,8 +10,7 @@ Module modXML
             objReader.WhitespaceHandling = Xml.WhitespaceHandling.All
             ' Parse the XML and return the text within the matching element.
             Do While objReader.Read
-                h = objReader.NodeType
-                If h = XmlNodeType.Element Then
+                If objReader.NodeType = XmlNodeType.Element Then
                     If LCase(objReader.Name) = LCase(szNode) Then
                         If objReader.Read Then
                             Return objReader.Value
