@@ -296,8 +296,8 @@ Public Class frmSettings
         Dim lCount As Long                          'Number of item 
         Dim i As Long
         Dim szItemFile As String                    'Path and file information 
-        Dim bDirectory As Boolean                   'File or Folder 
-        Dim bItemInserted As Boolean                'Item and Status information
+        Dim bHidden As Boolean                      'Hidden or visible
+        Dim bItemRemoved As Boolean                 'Item removed or not
         Dim bRes As Boolean
         UnHideFile = False
 
@@ -310,15 +310,15 @@ Public Class frmSettings
         For i = 0 To lCount - 1
             'Retrieve the file/folder information 
             bRes = m_ctrlHMFAx.GetItemFile(i, szItemFile) And _
-                    m_ctrlHMFAx.GetItemState(i, bDirectory)
+                    m_ctrlHMFAx.GetItemState(i, bHidden)
             If bRes Then
                 ' Paths are matched without regard to case. The hidden state is cleared before the
                 ' item is removed.
                 If LCase(szItemFile) = LCase(szFile) Then
                     'Remove item from control 
                     Call m_ctrlHMFAx.SetItemState(i, False)
-                    bItemInserted = m_ctrlHMFAx.RemoveAt(i)
-                    If bItemInserted Then
+                    bItemRemoved = m_ctrlHMFAx.RemoveAt(i)
+                    If bItemRemoved Then
                         'Item removed 
                         Exit For
                     Else
