@@ -57,7 +57,7 @@ Module ModGeneral
             ' Removes the executable path and all double quotes, which leaves only the arguments.
             ' overLimitSize splits these on tabs.
             szCommandLine = Trim(Replace(System.Environment.CommandLine, strExePath, "", , , CompareMethod.Text))
-            szCommandLine = Replace(szCommandLine, ControlChars.Quote, "", , , CompareMethod.Text)
+            szCommandLine = Replace(szCommandLine, Chr(34), "", , , CompareMethod.Text)
             If szCommandLine = "" Then
                 MessageBox.Show(LoadAString(523), LoadAString(301), MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Application.Exit()
@@ -381,7 +381,7 @@ err_handler:
             End If
         Next
         If Items > 1024 * 1024 Then
-            MsgBox(LoadAString(534), MsgBoxStyle.Exclamation, "Warning")
+            MsgBox(LoadAString(534), 48 + 0, "Warning")
             overLimitSize = True
             Exit Function
         End If
